@@ -42,9 +42,10 @@ Namespace SJVars
             ''' </summary>
             Public Shared Function Extract(ByVal XMLData As String, ByVal Tag As String) As String
                 Extract = ""
-                Dim Start As Integer = XMLData.IndexOf(CreateOpenTag(Tag))
+                Dim OpenTag As String = CreateOpenTag(Tag)
+                Dim Start As Integer = XMLData.IndexOf(OpenTag)
                 If Start < 0 Then Exit Function
-                Start += CreateOpenTag(Tag).Length
+                Start += OpenTag.Length
                 Dim Finish As Integer = XMLData.IndexOf(CreateCloseTag(Tag), Start)
                 If Finish < 0 Then Exit Function
                 Extract = Net.WebUtility.HtmlDecode(XMLData.Substring(Start, Finish - Start))
