@@ -84,7 +84,7 @@ Namespace SJVars
             ''' program's folder.
             ''' </summary>
             Public Shared Sub AddAction(ByVal ex As Exception, ByVal Method As Reflection.MethodBase)
-                Dim Line As String = Now.ToString("u") & vbTab & Method.DeclaringType.Name & "." & Method.Name & vbTab & ex.Message
+                Dim Line As String = Now.ToString("s") & vbTab & Method.DeclaringType.Name & "." & Method.Name & vbTab & ex.Message
                 Call IO.File.AppendAllText(IO.Path.Combine(AppContext.BaseDirectory, "SJVars.log"), Line & Environment.NewLine)
             End Sub
         End Class
