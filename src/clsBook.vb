@@ -87,31 +87,31 @@ Public Class clsBook
 
             Dim s As New System.Text.StringBuilder
             ' Two tabs place child elements one level under the tab-indented open tag.
-            Dim html As String = vbTab & vbTab
+            Dim indent As String = vbTab & vbTab
 
             s.AppendLine(vbTab & OpenTag)
             s.Append(BaseDataAsXML())
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseDate(EndMonth, "EndMonth"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.Enclose(StoreCode, "StoreCode"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.Enclose(ASIN, "ASIN"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.Enclose(SWID, "SWID"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.Enclose(TranType, "TranType"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseInt(UnitsSold, "UnitsSold"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseInt(UnitsLent, "UnitsLent"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseInt(UnitsRefunded, "UnitsRefunded"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseInt(NetUnits, "NetUnits"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseInt(FreeUnits, "FreeUnits"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.Enclose(PercentBorrows, "PercentBorrows"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseFloat(AvgList, "AvgList"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.Enclose(CurrencyCode, "CurrencyCode"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseFloat(AverageOfferPrice, "AverageOfferPrice"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseFloat(AverageFileSize, "AverageFileSize"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseFloat(AverageDelivery, "AverageDelivery"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseFloat(Royalty, "Royalty"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseDate(EndMonth, "EndMonth"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.Enclose(StoreCode, "StoreCode"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.Enclose(ASIN, "ASIN"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.Enclose(SWID, "SWID"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.Enclose(TranType, "TranType"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseInt(UnitsSold, "UnitsSold"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseInt(UnitsLent, "UnitsLent"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseInt(UnitsRefunded, "UnitsRefunded"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseInt(NetUnits, "NetUnits"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseInt(FreeUnits, "FreeUnits"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.Enclose(PercentBorrows, "PercentBorrows"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseFloat(AvgList, "AvgList"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.Enclose(CurrencyCode, "CurrencyCode"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseFloat(AverageOfferPrice, "AverageOfferPrice"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseFloat(AverageFileSize, "AverageFileSize"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseFloat(AverageDelivery, "AverageDelivery"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseFloat(Royalty, "Royalty"))
             ' The tag is "Smashwords", not the field's casing, and CreateFromXML must read the
             ' same name.
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseBool(SmashWords, "Smashwords"))
-            s.AppendLine(html & SJVars.clsShared.cHtml.EncloseBool(Kobo, "Kobo"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseBool(SmashWords, "Smashwords"))
+            s.AppendLine(indent & SJVars.clsShared.cHtml.EncloseBool(Kobo, "Kobo"))
 
             s.AppendLine(vbTab & CloseTag)
             DataAsXML = s.ToString
